@@ -52,10 +52,10 @@ Public Class Browser
         Return Regex.Matches(list, "<option[^>]*>([^<]*)<").Cast(Of Match).Select(Function(m) m.Groups(1).Value.Trim()).ToArray()
     End Function
 
-    ' The grid's rows below its header, each as the texts of its cells
+    ' The grid's rows below its header, less the pager's, each as the texts of its cells
     Public Function Rows() As String()()
         Dim grid = Regex.Match(Html, "<table[^>]*id=""GrShowReport"".*?</table>", RegexOptions.Singleline).Value
-        Return Regex.Matches(grid, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline).Cast(Of Match).Skip(1).
+        Return Regex.Matches(grid, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline).Cast(Of Match).Skip(1).Where(Function(r) Not r.Value.Contains("<table")).
             Select(Function(r) Regex.Matches(r.Value, "<td[^>]*>(.*?)</td>", RegexOptions.Singleline).Cast(Of Match).Select(Function(c) WebUtility.HtmlDecode(c.Groups(1).Value)).ToArray()).
             Where(Function(cells) cells.Length > 0).ToArray()
     End Function
