@@ -123,7 +123,6 @@ Public Class Report_CheckerTests
         Assert.NotEqual("", ErrorText())
         Assert.Empty(Page.Rows())
         Page.Post("CbDisplay", "CbDisplay", "on")
-        Page.Fields("lbError") = Nothing
         Show("ReportDate", "RdoDay", "TxtDisplay", "many")
         Assert.Contains("many", ErrorText())
         Show("TxtDisplay", "")
