@@ -231,7 +231,7 @@ Public Class Report_Checker
                 ClsFunc.AddDataTableIntoCbo(DtShop, DdlProductGroup, "ProductGroupName", "ProductGroupID", -1, True)
             End If
         Catch ex As Exception
-            Response.Write(ex.Message)
+            lbError.Text = ex.Message
         End Try
     End Sub
 
@@ -245,7 +245,7 @@ Public Class Report_Checker
                 ClsFunc.AddDataTableIntoCbo(dtProductDept, DdlProductDept, "ProductDeptName", "ProductDeptID", 0, True)
             End If
         Catch ex As Exception
-            Response.Write(ex.Message)
+            lbError.Text = ex.Message
         End Try
     End Sub
 

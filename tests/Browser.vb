@@ -6,9 +6,14 @@ Public Class Browser
     Public Fields As New Dictionary(Of String, String)
 
     Shared Sub New()
+        Execute(IO.File.ReadAllText("Data.sql"))
+    End Sub
+
+    ' Runs the statements on the test database
+    Public Shared Sub Execute(ByVal sqlStatement As String)
         Using cnn As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Database=posdb;User Id=pos;Password=pos")
             cnn.Open()
-            Call New MySql.Data.MySqlClient.MySqlCommand(IO.File.ReadAllText("Data.sql"), cnn).ExecuteNonQuery()
+            Call New MySql.Data.MySqlClient.MySqlCommand(sqlStatement, cnn).ExecuteNonQuery()
         End Using
     End Sub
 

@@ -40,6 +40,16 @@ Public Class Report_CheckerTests
         Page.Post("DDlProLevel", "DDlProLevel", "2")
         Assert.Equal({"All", "Bakery"}, Page.Options("DdlProductGroup"))
         Assert.Equal({"All", "Rice", "Noodle", "Coffee", "Bread"}, Page.Options("DdlProductDept"))
+        ' A failed lookup shows its message
+        For Each table In {"ProductGroup", "ProductDept"}
+            Browser.Execute("RENAME TABLE " & table & " TO Away")
+            Try
+                Page.Post("DDlProLevel", "DDlProLevel", If(table = "ProductGroup", "1", "2"))
+            Finally
+                Browser.Execute("RENAME TABLE Away TO " & table)
+            End Try
+            Assert.Equal("Table 'posdb." & table & "' doesn't exist", ErrorText())
+        Next
     End Sub
 
     <Fact>
