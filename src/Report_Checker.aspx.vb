@@ -107,8 +107,6 @@ Public Class Report_Checker
     ''====================================Page_Load Event==============================================================
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         objCnn = objDB.EstablishConnection
-        Dim k As Globalization.CultureInfo
-        k = Globalization.CultureInfo.InstalledUICulture
         If IsPostBack = False Then
             LblSession.Text = Session.SessionID
             Add_day()
@@ -143,7 +141,7 @@ Public Class Report_Checker
             ClsFunc.AddDataTableIntoCbo(dt, DDlProLevel, "ProductLevelName", "ProductLevelID", -1, False)
 
             ''================================ add ProductGroup ============================
-            Add_ProductGup()
+            Add_ProductGroup()
 
             ''================================ add ProductDept =========================== 
             Add_ProductDept()
@@ -221,8 +219,8 @@ Public Class Report_Checker
         Next
     End Sub
 
-    Sub Add_ProductGup()
-        '============================== Insert ProductGup ==========
+    Sub Add_ProductGroup()
+        '============================== Insert ProductGroup ==========
         Try
             Dim DtShop As DataTable
             DdlProductGroup.Items.Clear()
@@ -456,7 +454,7 @@ Public Class Report_Checker
     End Sub
 
     Protected Sub DDlProLevel_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Add_ProductGup()
+        Add_ProductGroup()
         Add_ProductDept()
     End Sub
 
