@@ -296,8 +296,8 @@ Public Class Report_Checker
                 Me.GrShowReport.DataBind()
             End If
         End If
-        Dim _Bostring As Boolean
-        Dim _Byear As Integer
+        Dim _IsLate As Boolean
+        Dim _DisplayTop As Integer
         Dim _Bdate As Date
         Dim _Edate As Date
         Dim _Sunday As String
@@ -310,37 +310,33 @@ Public Class Report_Checker
                 _Edate = New Date(DdlYearByDay.SelectedValue, DdlMonthByDay.SelectedValue, DdlDayByDay.SelectedValue)
             End If
             If RdoMonth.Checked = True Then
-                Dim _Bstartdate As Integer = 1
                 Dim _Benddate As Integer = Date.DaysInMonth(DdlYearByMonth.SelectedValue, DdlMonthByMonth.SelectedValue)
-                Dim _Bmonth1 As Integer = DdlMonthByMonth.SelectedValue
-                Dim _Bmonth2 As Integer = DdlMonthByMonth.SelectedValue
-                Dim _Byear1 As Integer = DdlYearByMonth.SelectedValue
-                Dim _Byear2 As Integer = DdlYearByMonth.SelectedValue
-                _Bdate = New Date(_Byear1, _Bmonth1, _Bstartdate)
-                _Edate = New Date(_Byear2, _Bmonth2, _Benddate)
+                Dim _Bmonth As Integer = DdlMonthByMonth.SelectedValue
+                Dim _Byear As Integer = DdlYearByMonth.SelectedValue
+                _Bdate = New Date(_Byear, _Bmonth, 1)
+                _Edate = New Date(_Byear, _Bmonth, _Benddate)
             End If
             If RdoBetweenDate.Checked = True Then
                 _Bdate = New Date(DdlStartYear.SelectedValue, DdlStartMonth.SelectedValue, DdlStartDay.SelectedValue)
                 _Edate = New Date(DdlEndYear.SelectedValue, DdlEndMonth.SelectedValue, DdlEndDay.SelectedValue)
             End If
             If CbBetweenTime.Checked = True Then
-                Dim _Byear3 As Integer = DdlStartYear.SelectedValue
-                Dim _Bmonth3 As Integer = DdlStartMonth.SelectedValue
-                Dim _Bdate1 As Integer = DdlStartDay.SelectedValue
-                Dim _ssecond As Integer = 0
-                _BTime = New Date(_Byear3, _Bmonth3, _Bdate1, DdlStartHour.SelectedValue, DdlStartMinute.SelectedValue, _ssecond)
-                _ETime = New Date(_Byear3, _Bmonth3, _Bdate1, DdlEndHour.SelectedValue, DdlEndMinute.SelectedValue, _ssecond)
+                Dim _StartYear As Integer = DdlStartYear.SelectedValue
+                Dim _StartMonth As Integer = DdlStartMonth.SelectedValue
+                Dim _StartDay As Integer = DdlStartDay.SelectedValue
+                _BTime = New Date(_StartYear, _StartMonth, _StartDay, DdlStartHour.SelectedValue, DdlStartMinute.SelectedValue, 0)
+                _ETime = New Date(_StartYear, _StartMonth, _StartDay, DdlEndHour.SelectedValue, DdlEndMinute.SelectedValue, 0)
             End If
             If RdoFast.Checked = True Then
-                _Bostring = False
+                _IsLate = False
             End If
             If RdoLate.Checked = True Then
-                _Bostring = True
+                _IsLate = True
             End If
             If TxtDisplay.Text = "" Then
-                _Byear = 0
+                _DisplayTop = 0
             Else
-                _Byear = CInt(TxtDisplay.Text)
+                _DisplayTop = CInt(TxtDisplay.Text)
             End If
             If ChbSunday.Checked = True Then
                 _Sunday = "1"
@@ -389,7 +385,7 @@ Public Class Report_Checker
                     _Sunday = ("7")
                 End If
             End If
-            If OrderProcessReport.DisplayOrderProcessAverageTimeReport(objDB, objCnn, LblSession.Text, DDlProLevel.SelectedValue, _Bdate, _Edate, _Sunday, CbBetweenTime.Checked, _BTime, _ETime, DdlProductGroup.SelectedValue, DdlProductDept.SelectedValue, _Bostring, _Byear, _dtSource, _result) = False Then
+            If OrderProcessReport.DisplayOrderProcessAverageTimeReport(objDB, objCnn, LblSession.Text, DDlProLevel.SelectedValue, _Bdate, _Edate, _Sunday, CbBetweenTime.Checked, _BTime, _ETime, DdlProductGroup.SelectedValue, DdlProductDept.SelectedValue, _IsLate, _DisplayTop, _dtSource, _result) = False Then
                 lbError.Text = _result
                 Return
             End If
